@@ -1,5 +1,3 @@
-Imports System.Web
-
 ' The application class that the page's designer names; no Global.asax goes with it.
 Namespace ASP
     Public Class global_asax

@@ -1,6 +1,3 @@
-Imports System.Configuration
-Imports Npgsql
-
 Namespace Passwordstate
 
     ' Runs SQL against the PostgreSQL database that web.config's connection string names.

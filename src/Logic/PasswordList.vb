@@ -1,5 +1,3 @@
-Imports System.Web
-
 Namespace Passwordstate
 
     ' Password lists and folders, their permissions for the signed-in user, and their place in the tree.
@@ -58,12 +56,12 @@ Namespace Passwordstate
             Execute("UPDATE PasswordLists SET InheritPermissions = true WHERE PasswordListID = @id", "id", ToID(passwordListID))
         End Sub
 
-        ' Gives toID the permissions of fromID; with replaceExisting, in place of its own.
-        Public Shared Sub CloneFolderPermissions(ByVal fromID As Object, ByVal folderName As String, ByVal toID As Object, ByVal replaceExisting As Boolean)
+        ' Gives the folder toPasswordListID the permissions of fromPasswordListID; with replaceExisting, in place of its own.
+        Public Shared Sub CloneFolderPermissions(ByVal fromPasswordListID As Object, ByVal folderName As String, ByVal toPasswordListID As Object, ByVal replaceExisting As Boolean)
             Execute("DELETE FROM PasswordListPermissions WHERE PasswordListID = @toID AND @replaceExisting;" &
                     " INSERT INTO PasswordListPermissions (PasswordListID, UserID, Permissions) SELECT @toID, UserID, Permissions FROM PasswordListPermissions WHERE PasswordListID = @fromID" &
                     " ON CONFLICT (PasswordListID, UserID) DO UPDATE SET Permissions = EXCLUDED.Permissions",
-                    "fromID", ToID(fromID), "toID", ToID(toID), "replaceExisting", replaceExisting)
+                    "fromID", ToID(fromPasswordListID), "toID", ToID(toPasswordListID), "replaceExisting", replaceExisting)
         End Sub
 
         Public Shared Sub AddTreeViewStateRecord(ByVal passwordListID As Object, ByVal parentID As Object)

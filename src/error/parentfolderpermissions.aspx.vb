@@ -1,7 +1,5 @@
-Imports System.Web
-
 ' Tells the user which permission on the parent folder stopped the new folder.
-Partial Class error_parentfolderpermissions
+Public Class error_parentfolderpermissions
     Inherits System.Web.UI.Page
 
     Protected WithEvents Permission As Global.System.Web.UI.WebControls.Label

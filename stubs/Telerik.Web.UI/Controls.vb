@@ -1,9 +1,6 @@
 ' Stand-in for the Telerik.Web.UI control library (Telerik UI for ASP.NET AJAX), which no
 ' package registry here serves. It holds only what the add-folder page and its markup use,
 ' built on System.Web's own controls: no AJAX, skins or client-side objects.
-Imports System.Web
-Imports System.Web.UI
-Imports System.Web.UI.WebControls
 
 Namespace Telerik.Web.UI
 
@@ -62,6 +59,13 @@ Namespace Telerik.Web.UI
     ' A drop-down list; its items go in through Items.Insert as RadComboBoxItems.
     Public Class RadComboBox
         Inherits DropDownList
+
+        ' Mono leaves the disabled attribute off a disabled list.
+        Public Overrides ReadOnly Property SupportsDisabledAttribute As Boolean
+            Get
+                Return True
+            End Get
+        End Property
     End Class
 
     Public Class RadComboBoxItem
