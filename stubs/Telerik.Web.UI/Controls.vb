@@ -46,6 +46,14 @@ Namespace Telerik.Web.UI
             TextMode = TextBoxMode.MultiLine
         End Sub
 
+        ' Mono indents the text within the text area, which would add to the Content at each postback.
+        Protected Overrides Sub Render(ByVal writer As HtmlTextWriter)
+            Dim indent As Integer = writer.Indent
+            writer.Indent = 0
+            MyBase.Render(writer)
+            writer.Indent = indent
+        End Sub
+
         Public Property Content() As String
             Get
                 Return Text
