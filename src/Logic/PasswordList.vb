@@ -19,8 +19,11 @@ Namespace Passwordstate
             Return Scalar("SELECT @id = 0 OR EXISTS (SELECT 1 FROM PasswordLists WHERE PasswordListID = @id AND IsFolder)", "id", ToID(passwordListID))
         End Function
 
+        ' Whether the signed-in user holds any permission on it.
         Public Shared Function CheckPasswordListRights(ByVal passwordListID As Object) As Boolean
-            Return Scalar("SELECT EXISTS (SELECT 1 FROM PasswordListPermissions WHERE PasswordListID = @id AND UserID = @userID)", "id", ToID(passwordListID), "userID", UserID())
+            Using dt As DataTable = CheckPasswordListFolderPermission(passwordListID)
+                Return dt.Rows.Count > 0
+            End Using
         End Function
 
         Public Shared Function CheckPasswordListFolderPermission(ByVal passwordListID As Object) As DataTable
