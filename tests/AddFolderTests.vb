@@ -58,6 +58,16 @@ Public Class AddFolderTests
         Assert.Contains("FolderSaved(1, 'False');", Browser.Html)
         Assert.Equal("", Browser.Value("Folder") & Browser.Value("Description"))
         Assert.Equal("0", Folder("ParentID"))
+
+        ' A save goes only under the folder that the page was opened for and checked.
+        Dim guest As Integer = AddParent("G")
+        Browser.Url = New Uri(Browser.Url, "?NodeID=" & guest)
+        Browser.PostBack("SaveAddButton", "Folder", "Web2")
+        Assert.Equal("/help/preventaddfolder.aspx", Browser.Url.AbsolutePath)
+        Browser.Get(Page)
+        Browser.PostBack("SaveButton", "Folder", "Web2", "HiddenSelectedTreeNode", CStr(guest))
+        Assert.Equal("/help/preventaddfolder.aspx", Browser.Url.AbsolutePath)
+        Assert.Equal("", Folder("ParentID", "Web2"))
     End Sub
 
     <Fact>

@@ -14,6 +14,7 @@ Partial Class passwords_shared_addfolder
         If Not Page.IsPostBack Then
 
             Common.QuerySessionStatus(Me.Page.Request.Url.AbsolutePath)
+            Session.Remove("AddFolderParentID")
 
             litHead.Text = System.Environment.NewLine & Common.ReturnCSSStyling()
 
@@ -181,6 +182,8 @@ Partial Class passwords_shared_addfolder
                 SaveAddButton.CssClass = "stLink2_Disabled"
             End If
 
+            ' The folder that passed the checks above: the only one a save may add the folder under
+            Session("AddFolderParentID") = If(Request.QueryString("NodeID") = "", Session("PasswordListID"), Request.QueryString("NodeID"))
 
         End If
     End Sub
@@ -229,6 +232,9 @@ Partial Class passwords_shared_addfolder
             Exit Sub
         End If
 
+        Dim parentID As String = If(Request.QueryString("NodeID") = "", HiddenSelectedTreeNode.Text, Request.QueryString("NodeID"))
+        If Session("AddFolderParentID") Is Nothing OrElse Val(parentID) <> Val(Session("AddFolderParentID")) Then Response.Redirect("/help/preventaddfolder.aspx")
+
         Dim intReturn As Integer = PasswordList.AddFolder(Folder.Text, Description.Text, Convert.ToBoolean(PreventDragDrop.SelectedValue), Convert.ToBoolean(ManualFolderPermissions.SelectedValue), Convert.ToBoolean(AllowPermissionProp.SelectedValue), RadEditor1.Content, Sites.SelectedValue, APIKey.Text, APIAllowedIPRanges.Text)
         If Session("InheritingPermissions") = True Then
             PasswordList.SetPasswordListInheritPermissions(intReturn)
@@ -264,6 +270,9 @@ Partial Class passwords_shared_addfolder
             RadAjaxManager1.Alert("Folder Name is a Required Field.")
             Exit Sub
         End If
+
+        Dim parentID As String = If(Request.QueryString("NodeID") = "", HiddenSelectedTreeNode.Text, Request.QueryString("NodeID"))
+        If Session("AddFolderParentID") Is Nothing OrElse Val(parentID) <> Val(Session("AddFolderParentID")) Then Response.Redirect("/help/preventaddfolder.aspx")
 
         Dim intReturn As Integer = PasswordList.AddFolder(Folder.Text, Description.Text, Convert.ToBoolean(PreventDragDrop.SelectedValue), Convert.ToBoolean(ManualFolderPermissions.SelectedValue), Convert.ToBoolean(AllowPermissionProp.SelectedValue), RadEditor1.Content, Sites.SelectedValue, APIKey.Text, APIAllowedIPRanges.Text)
         If Session("InheritingPermissions") = True Then
