@@ -224,6 +224,13 @@ Partial Class passwords_shared_addfolder
     End Sub
 
 
+    ' Sends a save away unless its parent (NodeID, else the hidden tree node) is the folder that the first load checked
+    Sub RefuseUncheckedParent()
+        Dim parentID As String = If(Request.QueryString("NodeID") = "", HiddenSelectedTreeNode.Text, Request.QueryString("NodeID"))
+        If Session("AddFolderParentID") Is Nothing OrElse Val(parentID) <> Val(Session("AddFolderParentID")) Then Response.Redirect("/help/preventaddfolder.aspx")
+    End Sub
+
+
     Protected Sub SaveButton_Click(ByVal sender As Object, ByVal e As EventArgs) Handles SaveButton.Click
 
         ' Force the user to add a name for the folder
@@ -232,8 +239,7 @@ Partial Class passwords_shared_addfolder
             Exit Sub
         End If
 
-        Dim parentID As String = If(Request.QueryString("NodeID") = "", HiddenSelectedTreeNode.Text, Request.QueryString("NodeID"))
-        If Session("AddFolderParentID") Is Nothing OrElse Val(parentID) <> Val(Session("AddFolderParentID")) Then Response.Redirect("/help/preventaddfolder.aspx")
+        RefuseUncheckedParent()
 
         Dim intReturn As Integer = PasswordList.AddFolder(Folder.Text, Description.Text, Convert.ToBoolean(PreventDragDrop.SelectedValue), Convert.ToBoolean(ManualFolderPermissions.SelectedValue), Convert.ToBoolean(AllowPermissionProp.SelectedValue), RadEditor1.Content, Sites.SelectedValue, APIKey.Text, APIAllowedIPRanges.Text)
         If Session("InheritingPermissions") = True Then
@@ -271,8 +277,7 @@ Partial Class passwords_shared_addfolder
             Exit Sub
         End If
 
-        Dim parentID As String = If(Request.QueryString("NodeID") = "", HiddenSelectedTreeNode.Text, Request.QueryString("NodeID"))
-        If Session("AddFolderParentID") Is Nothing OrElse Val(parentID) <> Val(Session("AddFolderParentID")) Then Response.Redirect("/help/preventaddfolder.aspx")
+        RefuseUncheckedParent()
 
         Dim intReturn As Integer = PasswordList.AddFolder(Folder.Text, Description.Text, Convert.ToBoolean(PreventDragDrop.SelectedValue), Convert.ToBoolean(ManualFolderPermissions.SelectedValue), Convert.ToBoolean(AllowPermissionProp.SelectedValue), RadEditor1.Content, Sites.SelectedValue, APIKey.Text, APIAllowedIPRanges.Text)
         If Session("InheritingPermissions") = True Then
