@@ -189,18 +189,16 @@ Partial Class passwords_shared_addfolder
     End Sub
 
     Protected Sub GenerateNewKeyButton_Click(ByVal sender As Object, ByVal e As EventArgs) Handles GenerateNewKeyButton.Click
-        Dim password As String = ""
-        password = RandomPassword.Generate(True, False, 32, 32, False, False, True, False, False, True, "abcdef", False, "", 1, 8, "P", "D", 0, "", False, "")
-        APIKey.Text = password
+        APIKey.Text = RandomPassword.Generate(True, False, 32, 32, False, False, True, False, False, True, "abcdef", False, "", 1, 8, "P", "D", 0, "", False, "")
     End Sub
 
 
     Sub QuerySites()
 
-        Dim dt As DataTable = SiteLocation.QuerySiteLocations(New String() {""}) : Dim dr As DataRow
+        Dim dt As DataTable = SiteLocation.QuerySiteLocations(New String() {""})
         Dim counter As Integer = 0
 
-        For Each dr In dt.Rows
+        For Each dr As DataRow In dt.Rows
             Dim SiteListValues As New Telerik.Web.UI.RadComboBoxItem
             ' The loop below loads the combo box with the site locations from the database
             SiteListValues.Text = dr("SiteLocation").ToString
@@ -265,7 +263,7 @@ Partial Class passwords_shared_addfolder
         PasswordList.UpdateTreePath(intReturn)
 
         Dim s As String = "FolderSaved(" & intReturn & ", 'True');"
-        ScriptManager.RegisterStartupScript(Me, Me.GetType(), "CloseWindow", s.ToString, True)
+        ScriptManager.RegisterStartupScript(Me, Me.GetType(), "CloseWindow", s, True)
     End Sub
 
 
@@ -307,7 +305,7 @@ Partial Class passwords_shared_addfolder
         Description.Text = ""
 
         Dim s As String = "FolderSaved(" & intReturn & ", 'False');"
-        ScriptManager.RegisterStartupScript(Me, Me.GetType(), "CloseWindow", s.ToString, True)
+        ScriptManager.RegisterStartupScript(Me, Me.GetType(), "CloseWindow", s, True)
 
     End Sub
 
