@@ -199,11 +199,11 @@ Partial Class passwords_shared_addfolder
         Dim counter As Integer = 0
 
         For Each dr As DataRow In dt.Rows
-            Dim SiteListValues As New Telerik.Web.UI.RadComboBoxItem
+            Dim siteItem As New Telerik.Web.UI.RadComboBoxItem
             ' The loop below loads the combo box with the site locations from the database
-            SiteListValues.Text = dr("SiteLocation").ToString
-            SiteListValues.Value = dr("SiteID")
-            Sites.Items.Insert(counter, SiteListValues)
+            siteItem.Text = dr("SiteLocation").ToString
+            siteItem.Value = dr("SiteID")
+            Sites.Items.Insert(counter, siteItem)
             counter = counter + 1
         Next
 
